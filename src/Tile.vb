@@ -1,0 +1,89 @@
+Public Class Tile
+    Public Picture As Image
+
+    'Declaration of Public Variables Used Only in this Class
+    Private Location As PointF
+    Private Velocity As Point
+    Private BounceWidth As Integer
+    Private BounceHeight As Integer
+    Private Angle As Integer
+    Private RotatedSize As SizeF
+    Private RotationPoint As PointF
+    ''' <summary>
+    ''' Shared so all tiles draw from one generator; separate time-seeded instances made in quick
+    ''' succession could repeat the same values.
+    ''' </summary>
+    Private Shared Rand As New Random
+
+    'Rotation takes place using Algebra, convert angle(degrees) to radians and store as decimal
+    Private Function getRad(ByVal Angle As Integer) As Decimal
+        Return CDec((Angle * Math.PI) / 180)
+    End Function
+    'Generalized rotation using algebra, used with getMatrix it transforms the given picture without ugly Math.cos(Math.PI(Angle/180))
+    Private Function getRotatedSize() As SizeF
+        Dim Rad As Decimal = getRad(Angle)
+        Dim SinRad As Decimal = Math.Abs(Math.Sin(Rad)), CosRad As Decimal = Math.Abs(Math.Cos(Rad))
+        ' Bounding box of the rotated picture: at 45 degrees, 100 * 0.707 + 100 * 0.707 gives
+        ' about 141 pixels.
+        Dim RotWidth As Decimal = CDec((PicHeight * SinRad) + (PicWidth * CosRad))
+        Dim RotHeight As Decimal = CDec((PicWidth * CosRad) + (PicHeight * SinRad))
+
+        Dim ReturnValue As New SizeF(CSng(RotWidth), CSng(RotHeight))
+        Return ReturnValue
+    End Function
+
+    ''' <summary>
+    ''' Direction flips only while moving toward an edge, so a tile still past it after turning is
+    ''' not flipped back on the next update. Each hit loads a new picture.
+    ''' </summary>
+    Public Sub update()
+        'Update Rotation
+        Angle += 10
+        ' Angle advances 10 degrees per update and stays within 0 to 360.
+        If Angle > 360 Then Angle = 0
+
+        'Update Location
+        Location += Velocity
+        'Get Rotated Size
+        RotatedSize = getRotatedSize()
+
+        'Has Piccy Reached The Border
+        If Velocity.X < 0 AndAlso Location.X <= 0 Then
+            'Change Direction Horizontal
+            Velocity.X = -Velocity.X
+            'Get A New Piccy
+            Picture = getNextPicture()
+        ElseIf Velocity.X > 0 AndAlso (Location.X + RotatedSize.Width) >= BounceWidth Then
+            'Change Direction Horizontal
+            Velocity.X = -Velocity.X
+            'Get A New Piccy
+            Picture = getNextPicture()
+        End If
+
+        'Has Piccy Reached The Border
+        If Velocity.Y < 0 AndAlso Location.Y <= 0 Then
+            'Change Direction Vertical
+            Velocity.Y = -Velocity.Y
+            'Get A New Piccy
+            Picture = getNextPicture()
+        ElseIf Velocity.Y > 0 AndAlso (Location.Y + RotatedSize.Width) >= BounceHeight Then
+            'Change Direction Vertical
+            Velocity.Y = -Velocity.Y
+            'Get A New Piccy
+            Picture = getNextPicture()
+        End If
+
+    End Sub
+    'Get the matrix 
+    Public Function getMatrix() As System.Drawing.Drawing2D.Matrix
+        Dim RotationRad As Decimal = getRad(Angle)
+        ' Offsets the 100 x 100 picture to the middle of its rotated bounding box; at 45 degrees,
+        ' (141 - 100) / 2 is about 20 pixels.
+        Dim LocationX As Decimal = CDec(Location.X + ((RotatedSize.Width - PicWidth) / 2)), LocationY As Decimal = CDec(Location.Y + ((RotatedSize.Width - PicHeight) / 2))
+        Dim ReturnValue As New System.Drawing.Drawing2D.Matrix
+        ReturnValue.Translate(CSng(LocationX), CSng(LocationY))
+        ReturnValue.RotateAt(Angle, RotationPoint)
+        Return ReturnValue
+    End Function
+
+End Class

@@ -15,6 +15,19 @@ Public Class Tile
     ''' </summary>
     Private Shared Rand As New Random
 
+    'Set Up A Tile That Bounces Around An Area Of The Given Size
+    Public Sub New(ByVal Width As Integer, ByVal Height As Integer)
+        BounceWidth = Width
+        BounceHeight = Height
+        'Start Somewhere Random Inside The Area, Moving On Both Axes
+        Location = New PointF(Rand.Next(0, Width - PicWidth), Rand.Next(0, Height - PicHeight))
+        Velocity = New Point(Rand.Next(1, 10), Rand.Next(1, 10))
+        'Turn About The Centre Of The Piccy
+        RotationPoint = New PointF(PicWidth / 2, PicHeight / 2)
+        'Get The First Piccy
+        Picture = getNextPicture()
+    End Sub
+
     'Rotation takes place using Algebra, convert angle(degrees) to radians and store as decimal
     Private Function getRad(ByVal Angle As Integer) As Decimal
         Return CDec((Angle * Math.PI) / 180)

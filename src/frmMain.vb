@@ -9,12 +9,12 @@ Public Class frmMain
     'Top Level Declarations
 
     'Our nifty class declarations for all of the images
-    Private PicContainer As List(Of Tile)
+    Private PicContainer As New List(Of Tile)
 
     'The Border Rectangle at the Main Form
-    Private BorderRect As Rectangle
+    Private BorderRect As New Rectangle(0, 0, PicWidth, PicHeight)
     'The Pen with which the BorderRect is drawn
-    Private BorderPen As Pen
+    Private BorderPen As Pen = Pens.White
 
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

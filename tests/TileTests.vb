@@ -29,7 +29,7 @@ Public Class TileTests
 
             Dim Matrix As Drawing2D.Matrix = T.getMatrix()
             If I <= 35 Then
-                ' Each update turns the picture another 10 degrees.
+                ' Each update turns the picture another 10 degrees, up to 350 (update lets Angle stand at 360 for one update before 0).
                 Dim Degrees As Double = Math.Atan2(Matrix.Elements(1), Matrix.Elements(0)) * 180 / Math.PI
                 Assert.Equal((I * 10 + 180) Mod 360 - 180, Degrees, 1)
             End If

@@ -47,7 +47,7 @@ Public Class Tile
 
     ''' <summary>
     ''' Direction flips only while moving toward an edge, so a tile still past it after turning is
-    ''' not flipped back on the next update. Each hit loads a new picture.
+    ''' not flipped back on the next update. Each hit releases the picture and loads a new one.
     ''' </summary>
     Public Sub update()
         'Update Rotation
@@ -65,11 +65,13 @@ Public Class Tile
             'Change Direction Horizontal
             Velocity.X = -Velocity.X
             'Get A New Piccy
+            Picture.Dispose()
             Picture = getNextPicture()
         ElseIf Velocity.X > 0 AndAlso (Location.X + RotatedSize.Width) >= BounceWidth Then
             'Change Direction Horizontal
             Velocity.X = -Velocity.X
             'Get A New Piccy
+            Picture.Dispose()
             Picture = getNextPicture()
         End If
 
@@ -78,11 +80,13 @@ Public Class Tile
             'Change Direction Vertical
             Velocity.Y = -Velocity.Y
             'Get A New Piccy
+            Picture.Dispose()
             Picture = getNextPicture()
         ElseIf Velocity.Y > 0 AndAlso (Location.Y + RotatedSize.Width) >= BounceHeight Then
             'Change Direction Vertical
             Velocity.Y = -Velocity.Y
             'Get A New Piccy
+            Picture.Dispose()
             Picture = getNextPicture()
         End If
 

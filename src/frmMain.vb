@@ -49,7 +49,10 @@ Public Class frmMain
             'Update Image Variables So Next Draw Occurs At The Correct Place
             t.update()
             'Apply te transfrmations in the matrix t.getMatrix
-            e.Graphics.Transform = t.getMatrix
+            ' The Transform setter copies the matrix, so it is released at once.
+            Using Matrix As System.Drawing.Drawing2D.Matrix = t.getMatrix
+                e.Graphics.Transform = Matrix
+            End Using
             e.Graphics.DrawImageUnscaled(t.Picture, 0, 0)
             e.Graphics.DrawRectangle(BorderPen, BorderRect)
         Next

@@ -54,7 +54,9 @@ Module modMain
         Dim M As Image
 
         'Bitmap(Filename, Image)=Resize
-        M = New System.Drawing.Bitmap(System.Drawing.Image.FromFile(ImgFromArray), PicWidth, PicHeight)
+        Using Loaded As Image = System.Drawing.Image.FromFile(ImgFromArray)
+            M = New System.Drawing.Bitmap(Loaded, PicWidth, PicHeight)
+        End Using
         Return M
     End Function
 

@@ -25,7 +25,11 @@ Public Class TileTests
         For I As Integer = 1 To 1000
             Dim Before As Image = T.Picture
             T.update()
-            If T.Picture IsNot Before Then PictureChanges += 1
+            If T.Picture IsNot Before Then
+                PictureChanges += 1
+                ' The replaced picture is released.
+                Assert.Throws(Of ArgumentException)(Function() Before.Width)
+            End If
 
             Dim Matrix As Drawing2D.Matrix = T.getMatrix()
             If I <= 35 Then

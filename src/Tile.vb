@@ -93,7 +93,6 @@ Public Class Tile
     End Sub
     'Get the matrix 
     Public Function getMatrix() As System.Drawing.Drawing2D.Matrix
-        Dim RotationRad As Decimal = getRad(Angle)
         ' Offsets the 100 x 100 picture to the middle of its rotated bounding box; at 45 degrees,
         ' (141 - 100) / 2 is about 20 pixels.
         Dim LocationX As Decimal = CDec(Location.X + ((RotatedSize.Width - PicWidth) / 2)), LocationY As Decimal = CDec(Location.Y + ((RotatedSize.Width - PicHeight) / 2))

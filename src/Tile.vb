@@ -38,11 +38,10 @@ Public Class Tile
         Dim SinRad As Decimal = Math.Abs(Math.Sin(Rad)), CosRad As Decimal = Math.Abs(Math.Cos(Rad))
         ' Bounding box of the rotated picture: at 45 degrees, 100 * 0.707 + 100 * 0.707 gives
         ' about 141 pixels.
-        Dim RotWidth As Decimal = CDec((PicHeight * SinRad) + (PicWidth * CosRad))
-        Dim RotHeight As Decimal = CDec((PicWidth * CosRad) + (PicHeight * SinRad))
+        Dim RotWidth As Decimal = (PicHeight * SinRad) + (PicWidth * CosRad)
+        Dim RotHeight As Decimal = (PicWidth * CosRad) + (PicHeight * SinRad)
 
-        Dim ReturnValue As New SizeF(CSng(RotWidth), CSng(RotHeight))
-        Return ReturnValue
+        Return New SizeF(CSng(RotWidth), CSng(RotHeight))
     End Function
 
     ''' <summary>

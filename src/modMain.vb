@@ -14,7 +14,7 @@ Module modMain
     Private Path As String = Application.StartupPath
     Private Rand As New Random
 
-    Private Function getImageArray(ByVal Path As String)
+    Private Function getImageArray(ByVal Path As String) As String()
         Dim Files As New List(Of String)
 
         'Define which file extensions we are looking through

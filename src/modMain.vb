@@ -51,13 +51,10 @@ Module modMain
         'This array item is a string
         Dim ImgFromArray As String = ImageArray(ImgIndex)
         ' Every picture is scaled to 100 x 100 whatever its aspect ratio.
-        Dim M As Image
-
         'Bitmap(Filename, Image)=Resize
         Using Loaded As Image = System.Drawing.Image.FromFile(ImgFromArray)
-            M = New System.Drawing.Bitmap(Loaded, PicWidth, PicHeight)
+            Return New System.Drawing.Bitmap(Loaded, PicWidth, PicHeight)
         End Using
-        Return M
     End Function
 
 End Module

@@ -1,7 +1,7 @@
 Public Class Tile
     Public Picture As Image
 
-    'Declaration of Public Variables Used Only in this Class
+    'Declaration of Private Variables Used Only in this Class
     Private Location As PointF
     Private Velocity As Point
     Private BounceWidth As Integer
